@@ -31,17 +31,18 @@ Public Class Form1
 
     Private Sub getPasswordIfNecessary()
         If Settings.FileIsEncrypted() Then
-            Dim getPw As New GetPassword()
-            getPw.ShowDialog()
-            If (Not getPw.SubmitPressed) Then
-                Throw New Exception("cancel pressed")
-            End If
-            ' The password is set before any account list is read, since the list comes from the
-            ' encrypted file.
-            Settings.SetPassword(getPw.Password.Text)
-            ' Checking the box raises CheckedChanged, which does nothing here because the file is
-            ' already encrypted.
-            UsePasswordCheckbox.Checked = True
+            Using getPw As New GetPassword()
+                getPw.ShowDialog()
+                If (Not getPw.SubmitPressed) Then
+                    Throw New Exception("cancel pressed")
+                End If
+                ' The password is set before any account list is read, since the list comes from the
+                ' encrypted file.
+                Settings.SetPassword(getPw.Password.Text)
+                ' Checking the box raises CheckedChanged, which does nothing here because the file is
+                ' already encrypted.
+                UsePasswordCheckbox.Checked = True
+            End Using
         End If
     End Sub
 
@@ -88,20 +89,21 @@ Public Class Form1
 
     Private Sub AddAccountButton_Click(sender As Object, e As EventArgs) Handles AddAccountButton.Click
         Try
-            Dim acct As New Account
-            acct.ActionDescription.Text = "Add new 2 Factor Account"
-            acct.ShowDialog()
-            If Not acct.SavedClicked Then
-                Return
-            End If
+            Using acct As New Account
+                acct.ActionDescription.Text = "Add new 2 Factor Account"
+                acct.ShowDialog()
+                If Not acct.SavedClicked Then
+                    Return
+                End If
 
-            Dim account As New Settings.Account(acct.AccountName.Text, acct.SecretKey.Text)
-            Settings.AddAccount(account)
+                Dim account As New Settings.Account(acct.AccountName.Text, acct.SecretKey.Text)
+                Settings.AddAccount(account)
 
-            Dim listOfAccountNames = Settings.GetListOfAccountNames()
-            NameListComboBox.DataSource = listOfAccountNames
-            ' Selecting the last entry relies on AddAccount appending the new account.
-            NameListComboBox.SelectedIndex = listOfAccountNames.Count - 1
+                Dim listOfAccountNames = Settings.GetListOfAccountNames()
+                NameListComboBox.DataSource = listOfAccountNames
+                ' Selecting the last entry relies on AddAccount appending the new account.
+                NameListComboBox.SelectedIndex = listOfAccountNames.Count - 1
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message, , "CAREWare 2FA")
         End Try
@@ -187,28 +189,29 @@ Public Class Form1
 
     Private Sub EditButton_Click(sender As Object, e As EventArgs) Handles EditButton.Click
         Try
-            Dim acct As New Account
-            acct.ActionDescription.Text = "Edit existing 2 Factor Account"
+            Using acct As New Account
+                acct.ActionDescription.Text = "Edit existing 2 Factor Account"
 
-            Dim account = Settings.GetAccount(NameListComboBox.SelectedIndex)
-            acct.AccountName.Text = account.Name
-            acct.SecretKey.Text = account.Key
+                Dim account = Settings.GetAccount(NameListComboBox.SelectedIndex)
+                acct.AccountName.Text = account.Name
+                acct.SecretKey.Text = account.Key
 
-            acct.ShowDialog()
-            If Not acct.SavedClicked Then
-                Return
-            End If
+                acct.ShowDialog()
+                If Not acct.SavedClicked Then
+                    Return
+                End If
 
-            ' OK clicked
-            Dim idx As Integer = NameListComboBox.SelectedIndex
-            Dim editedAccount As New Settings.Account(acct.AccountName.Text, acct.SecretKey.Text)
-            Settings.EditAccount(idx, editedAccount)
+                ' OK clicked
+                Dim idx As Integer = NameListComboBox.SelectedIndex
+                Dim editedAccount As New Settings.Account(acct.AccountName.Text, acct.SecretKey.Text)
+                Settings.EditAccount(idx, editedAccount)
 
-            Dim listOfAccountNames = Settings.GetListOfAccountNames()
-            NameListComboBox.DataSource = listOfAccountNames
-            ' Recomputes the code for the edited key, since rebinding may not raise a change
-            ' event.
-            NameListComboBox_SelectedIndexChanged(Nothing, Nothing)
+                Dim listOfAccountNames = Settings.GetListOfAccountNames()
+                NameListComboBox.DataSource = listOfAccountNames
+                ' Recomputes the code for the edited key, since rebinding may not raise a change
+                ' event.
+                NameListComboBox_SelectedIndexChanged(Nothing, Nothing)
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message, , "CAREWare 2FA")
         End Try
@@ -229,15 +232,16 @@ Public Class Form1
                 End If
             Else
                 If Not Settings.FileIsEncrypted Then
-                    Dim newPw As New NewPassword
-                    newPw.ShowDialog()
-                    If newPw.SavePressed Then
-                        Settings.TurnEncryptionOn(newPw.Password.Text)
-                    Else
-                        ' Reverting to unchecked re-enters this handler, which does nothing while
-                        ' the file is still unencrypted.
-                        UsePasswordCheckbox.Checked = Not UsePasswordCheckbox.Checked
-                    End If
+                    Using newPw As New NewPassword
+                        newPw.ShowDialog()
+                        If newPw.SavePressed Then
+                            Settings.TurnEncryptionOn(newPw.Password.Text)
+                        Else
+                            ' Reverting to unchecked re-enters this handler, which does nothing while
+                            ' the file is still unencrypted.
+                            UsePasswordCheckbox.Checked = Not UsePasswordCheckbox.Checked
+                        End If
+                    End Using
                 End If
             End If
         Catch ex As Exception

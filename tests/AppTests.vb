@@ -6,7 +6,7 @@ Public Class AppTests
 
     <Fact>
     Public Sub FirstStartWritesAnEmptyProfileAndHidesTheCode()
-        Fresh()
+        FirstStart()
         Using f As New Form1()
             f.Show()
             Assert.Empty(StoredAccounts())
@@ -19,7 +19,7 @@ Public Class AppTests
 
     <Fact>
     Public Sub ShowsTheCodeOfTheSelectedAccount()
-        Fresh()
+        FirstStart()
         Settings.AddAccount(New Settings.Account("first", "JBSWY3DPEHPK3PXP"))
         Settings.AddAccount(New Settings.Account("second", "GEZDGNBVGY3TQOJQ"))
         Using f As New Form1()
@@ -36,7 +36,7 @@ Public Class AppTests
 
     <Fact>
     Public Sub AddEditAndDeleteByIndexKeepTheFileOrder()
-        Fresh()
+        FirstStart()
         For Each name In {"a", "b", "c"}
             Settings.AddAccount(New Settings.Account(name, "KEY" & name))
         Next

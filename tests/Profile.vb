@@ -7,8 +7,15 @@ Module Profile
     ''' <summary>
     ''' No settings file and no password, as at the first start of a new process.
     ''' </summary>
-    Public Sub Fresh()
+    Public Sub FirstStart()
         File.Delete(SettingsFile)
+        Restart()
+    End Sub
+
+    ''' <summary>
+    ''' No password, as in a new process that finds the file already there.
+    ''' </summary>
+    Public Sub Restart()
         GetType(Settings).GetField("mKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, New Byte() {})
     End Sub
 

@@ -6,7 +6,7 @@ Imports OtpNet
 Public Class Settings
     ''' <summary>
     ''' An empty key means no password is set. Saves write plain JSON while it is empty and encrypt
-    ''' once it is set. The key is shared and kept for the life of the process.
+    ''' once it is set. The key is shared, and kept until encryption is turned off.
     ''' </summary>
     Private Shared mKey As Byte() = {}
 
@@ -156,6 +156,7 @@ Public Class Settings
 
         Dim filepath As String = Path.Combine(pathToSettingsFile(), "Cw2FaSettings.txt")
         File.WriteAllText(filepath, settingAsJSON)
+        mKey = {}
     End Sub
 
     Public Shared Sub TurnEncryptionOn(password As String)

@@ -21,7 +21,7 @@ Public Class JSON
             s = s.GetKnownObjectAsDictionary().Item(pathParts(i))
         Next
 
-        If Not s.GetKnownObjectAsDictionary().ContainsKey(pathParts(pathParts.Length - 1)) Then
+        If (s.ValueType <> JSONValue.JSONValueType.Object) OrElse (Not s.GetKnownObjectAsDictionary().ContainsKey(pathParts(pathParts.Length - 1))) Then
             Return New ezjson.JSONRval(Nothing, False)
         Else
             s = s.GetKnownObjectAsDictionary().Item(pathParts(pathParts.Length - 1))

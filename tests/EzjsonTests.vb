@@ -29,6 +29,21 @@ Public Class EzjsonTests
     End Sub
 
     <Fact>
+    Public Sub NumbersAreReadAndWrittenWithAPointWhateverTheCulture()
+        Dim was = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dim written = JSON.EncodeToStr(JSON.DecodeFromStr("{""n"":1.5}"))
+            Assert.Contains("""n"":1.5", written)
+            Assert.Equal(1.5, JSON.DecodeFromStr(written)("n").GetKnownDouble())
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = was
+        End Try
+        Dim notANumber As New Dictionary(Of String, JSONValue) From {{"n", New JSONValue(Double.NaN)}}
+        Assert.ThrowsAny(Of Exception)(Sub() JSON.EncodeToStr(notANumber))
+    End Sub
+
+    <Fact>
     Public Sub GetValueOfFindsOnlyAValueOfTheAskedTypeAtThePath()
         Dim d = JSON.DecodeFromStr(Doc)
         Dim found = JSON.GetValueOf("inner/deep/neg", d, JSONValue.JSONValueType.Number)

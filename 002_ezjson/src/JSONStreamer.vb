@@ -192,9 +192,10 @@ Public Class JSONStreamer
     Private Function ReadJSONNumber(ByVal pStream As StringReader) As Double
         Dim myResult As Double = 0.0
         Try
-            ' Any parse failure, including malformed text such as "1-2" or an end-of-input error
-            ' from ReadToEndOfDigits, is swallowed and gives 0.0.
-            myResult = Double.Parse(ReadToEndOfDigits(pStream))
+            ' JSON numbers always use '.', whatever the machine's culture. Any parse failure, including
+            ' malformed text such as "1-2" or an end-of-input error from ReadToEndOfDigits, is
+            ' swallowed and gives 0.0.
+            myResult = Double.Parse(ReadToEndOfDigits(pStream), System.Globalization.CultureInfo.InvariantCulture)
         Catch ex As Exception
         End Try
         Return myResult

@@ -200,17 +200,19 @@ Public Class JSONValue
         End Sub
 
         ''' <summary>
-        ''' Confirms the text form parses back as a Double before writing. On failure this throws
-        ''' and nothing is written for this value.
+        ''' Confirms the text form parses back as a Double before writing, always with '.' whatever the
+        ''' culture. NaN and infinity have no JSON form. On failure this throws and nothing is written
+        ''' for this value.
         ''' </summary>
         Public Sub WriteJSON(ByVal pStream As StreamWriter)
             Try
-                Double.Parse(Value.ToString())
+                If Double.IsNaN(Value) OrElse Double.IsInfinity(Value) Then Throw New ArgumentException()
+                Double.Parse(Value.ToString(System.Globalization.CultureInfo.InvariantCulture), System.Globalization.CultureInfo.InvariantCulture)
 
             Catch ex As Exception
                 Throw New Exception("Unable to parse numeric value.")
             End Try
-            pStream.Write(Value.ToString())
+            pStream.Write(Value.ToString(System.Globalization.CultureInfo.InvariantCulture))
         End Sub
 
     End Class

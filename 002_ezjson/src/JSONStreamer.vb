@@ -88,8 +88,10 @@ Public Class JSONStreamer
         Select Case c
             Case Tab
                 chars.Add("t"c)
-            Case Linefeed, NewLine
+            Case Linefeed
                 chars.Add("n"c)
+            Case NewLine
+                chars.AddRange("u000b")
             Case Backslash
                 chars.Add(Backslash)
             Case Quote
@@ -193,10 +195,10 @@ Public Class JSONStreamer
         Dim myResult As Double = 0.0
         Try
             ' JSON numbers always use '.', whatever the machine's culture. Any parse failure, including
-            ' malformed text such as "1-2" or an end-of-input error from ReadToEndOfDigits, is
-            ' swallowed and gives 0.0.
+            ' malformed text such as "1-2" or an end-of-input error from ReadToEndOfDigits, fails the read.
             myResult = Double.Parse(ReadToEndOfDigits(pStream), System.Globalization.CultureInfo.InvariantCulture)
         Catch ex As Exception
+            Throw
         End Try
         Return myResult
     End Function

@@ -208,8 +208,9 @@ Public Class Form1
 
                 Dim listOfAccountNames = Settings.GetListOfAccountNames()
                 NameListComboBox.DataSource = listOfAccountNames
-                ' Recomputes the code for the edited key, since rebinding may not raise a change
-                ' event.
+                ' Rebinding selects the first entry, so the edited account is selected again. Its code
+                ' is recomputed for the edited key, since that may raise no change event.
+                NameListComboBox.SelectedIndex = idx
                 NameListComboBox_SelectedIndexChanged(Nothing, Nothing)
             End Using
         Catch ex As Exception

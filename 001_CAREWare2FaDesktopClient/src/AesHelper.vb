@@ -35,19 +35,20 @@ Public Class AesHelper
         rnd.GetBytes(iv)
 
         ' Setup up AES.
-        Dim aes = New AesCryptoServiceProvider()
-        aes.Mode = CipherMode.CBC
-        aes.Padding = PaddingMode.PKCS7
-        aes.Key = key
-        aes.IV = iv
+        Using aes = New AesCryptoServiceProvider()
+            aes.Mode = CipherMode.CBC
+            aes.Padding = PaddingMode.PKCS7
+            aes.Key = key
+            aes.IV = iv
 
-        ' Encrypt and add IV to the beginning.
-        Dim ms As MemoryStream = New MemoryStream()
-        Dim cs = New CryptoStream(ms, aes.CreateEncryptor(), CryptoStreamMode.Write)
-        cs.Write(data, 0, data.Length)
-        ' Writes the final PKCS7-padded block; without it the tail of the data never reaches ms.
-        cs.FlushFinalBlock()
-        cipherText = ms.ToArray()
+            ' Encrypt and add IV to the beginning.
+            Using ms As MemoryStream = New MemoryStream(), transform = aes.CreateEncryptor(), cs = New CryptoStream(ms, transform, CryptoStreamMode.Write)
+                cs.Write(data, 0, data.Length)
+                ' Writes the final PKCS7-padded block; without it the tail of the data never reaches ms.
+                cs.FlushFinalBlock()
+                cipherText = ms.ToArray()
+            End Using
+        End Using
 
         ' Create HMAC of the cipherText.
         Dim hash = CreateHmac(key, cipherText)
@@ -89,18 +90,19 @@ Public Class AesHelper
         End If
 
         ' Setup up AES.
-        Dim aes = New AesCryptoServiceProvider()
-        aes.Mode = CipherMode.CBC
-        aes.Padding = PaddingMode.PKCS7
-        aes.Key = key
-        aes.IV = iv
+        Using aes = New AesCryptoServiceProvider()
+            aes.Mode = CipherMode.CBC
+            aes.Padding = PaddingMode.PKCS7
+            aes.Key = key
+            aes.IV = iv
 
-        ' Decrypt.
-        Dim ms As MemoryStream = New MemoryStream()
-        Dim cs = New CryptoStream(ms, aes.CreateDecryptor(), CryptoStreamMode.Write)
-        cs.Write(cipherText, 0, cipherText.Length)
-        cs.FlushFinalBlock()
-        returnValue = ms.ToArray()
+            ' Decrypt.
+            Using ms As MemoryStream = New MemoryStream(), transform = aes.CreateDecryptor(), cs = New CryptoStream(ms, transform, CryptoStreamMode.Write)
+                cs.Write(cipherText, 0, cipherText.Length)
+                cs.FlushFinalBlock()
+                returnValue = ms.ToArray()
+            End Using
+        End Using
 
         Return returnValue
     End Function
@@ -131,12 +133,14 @@ Public Class AesHelper
     ''' SHA-256 always yields the 32-byte key that Encrypt and Decrypt require.
     ''' </summary>
     Public Shared Function StringToKey(key As String) As Byte()
-        Dim cipher = SHA256.Create()
-        Return cipher.ComputeHash(System.Text.Encoding.UTF8.GetBytes(key))
+        Using cipher = SHA256.Create()
+            Return cipher.ComputeHash(System.Text.Encoding.UTF8.GetBytes(key))
+        End Using
     End Function
 
     Private Shared Function CreateHmac(key As Byte(), data As Byte()) As Byte()
-        Dim hm = New HMACSHA256(key)
-        Return hm.ComputeHash(data)
+        Using hm = New HMACSHA256(key)
+            Return hm.ComputeHash(data)
+        End Using
     End Function
 End Class

@@ -53,7 +53,6 @@ Public Class Settings
     ''' DeleteAccount.
     ''' </summary>
     Public Shared Function GetListOfAccountNames() As List(Of String)
-        Dim names As New List(Of String)
         Dim settings As Dictionary(Of String, JSONValue) = getSettings()
         Dim acctNames As New List(Of String)
         For Each obj In getAccountsList(settings)
@@ -69,7 +68,7 @@ Public Class Settings
     End Function
 
 
-    Private Shared Function pathToSettingsFile() As String
+    Private Shared Function pathToSettingsFolder() As String
         Dim folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "Cw2FaSettings")
         If Not Directory.Exists(folder) Then
             Directory.CreateDirectory(folder)
@@ -83,12 +82,11 @@ Public Class Settings
     End Function
 
     Private Shared Function GetFileAsString() As String
-        Dim filepath As String = Path.Combine(pathToSettingsFile(), "Cw2FaSettings.txt")
+        Dim filepath As String = Path.Combine(pathToSettingsFolder(), "Cw2FaSettings.txt")
         ' The first read creates the file with an empty Accounts array, unencrypted.
         If Not File.Exists(filepath) Then
-            Dim obj = defaultSettingsObj()
-            Dim limit = JSON.EncodeToStr(defaultSettingsObj)
-            File.WriteAllText(filepath, limit)
+            Dim settingAsJSON = JSON.EncodeToStr(defaultSettingsObj)
+            File.WriteAllText(filepath, settingAsJSON)
         End If
 
         Return File.ReadAllText(filepath)
@@ -101,16 +99,16 @@ Public Class Settings
         Return Not contents.StartsWith("{")
     End Function
 
-    Private Shared Function saveSettings(settings As Dictionary(Of String, JSONValue))
+    Private Shared Sub saveSettings(settings As Dictionary(Of String, JSONValue))
         Dim settingAsJSON As String = JSON.EncodeToStr(settings)
 
         If mKey.Length > 0 Then
             settingAsJSON = encryptContents(settingAsJSON)
         End If
 
-        Dim filepath As String = Path.Combine(pathToSettingsFile(), "Cw2FaSettings.txt")
+        Dim filepath As String = Path.Combine(pathToSettingsFolder(), "Cw2FaSettings.txt")
         File.WriteAllText(filepath, settingAsJSON)
-    End Function
+    End Sub
 
     Private Shared Function getSettings() As Dictionary(Of String, JSONValue)
         Dim contents As String = GetFileAsString()
@@ -154,7 +152,7 @@ Public Class Settings
         Dim settings As Dictionary(Of String, JSONValue) = getSettings()
         settingAsJSON = JSON.EncodeToStr(settings)
 
-        Dim filepath As String = Path.Combine(pathToSettingsFile(), "Cw2FaSettings.txt")
+        Dim filepath As String = Path.Combine(pathToSettingsFolder(), "Cw2FaSettings.txt")
         File.WriteAllText(filepath, settingAsJSON)
         mKey = {}
     End Sub

@@ -112,29 +112,26 @@ Public Class AesHelper
             Throw New Exception("String cannot be null or zero length.")
         End If
         Dim length = str.Length
-        Dim bar As Char = Nothing
         ' Copies raw UTF-16 code units, 2 bytes per Char, so "abc" becomes 6 bytes.
-        Dim data = New Byte(length * Len(bar) - 1) {}
+        Dim data = New Byte(length * Len(New Char) - 1) {}
         System.Buffer.BlockCopy(str.ToCharArray(), 0, data, 0, data.Length)
         Return data
     End Function
 
     Public Shared Function BytesToString(bytes As Byte()) As String
         Dim length As Double = bytes.Length
-        Dim bar As Char = Nothing
         ' Inverse of StringToBytes: 6 bytes give back "abc".
-        Dim data = New Char(length / Len(bar) - 1) {}
+        Dim data = New Char(length / Len(New Char) - 1) {}
         System.Buffer.BlockCopy(bytes, 0, data, 0, bytes.Length)
-        Dim str = New String(data)
-        Return str
+        Return New String(data)
     End Function
 
     ''' <summary>
     ''' SHA-256 always yields the 32-byte key that Encrypt and Decrypt require.
     ''' </summary>
     Public Shared Function StringToKey(key As String) As Byte()
-        Using cipher = SHA256.Create()
-            Return cipher.ComputeHash(System.Text.Encoding.UTF8.GetBytes(key))
+        Using sha = SHA256.Create()
+            Return sha.ComputeHash(System.Text.Encoding.UTF8.GetBytes(key))
         End Using
     End Function
 

@@ -51,13 +51,13 @@ Public Class Form1
 
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         Try
-            Dim dd = Now
+            Dim currentTime = Now
             Dim boolRefresh As Boolean = False
 
             ' Window -1 lets the first tick through. After that, work runs once per clock second,
             ' and the code is recomputed only when the second crosses 0 or 30.
-            If window = -1 OrElse dd.Second <> lastSecond Then
-                lastSecond = dd.Second
+            If window = -1 OrElse currentTime.Second <> lastSecond Then
+                lastSecond = currentTime.Second
 
                 If lastSecond < 30 Then
                     If window <> 0 Then
@@ -76,7 +76,7 @@ Public Class Form1
                 ' which is the bar's Maximum.
                 TimeLeftLabel.Text = "This code expires in " & (30 - (lastSecond - window)).ToString & " seconds."
                 ProgressBar.Value = 30 - (lastSecond - window)
-                SysClockLabel.Text = "Time used to calculate code: " & dd.ToString("h:mm:ss")
+                SysClockLabel.Text = "Time used to calculate code: " & currentTime.ToString("h:mm:ss")
 
                 If boolRefresh Then
                     NameListComboBox_SelectedIndexChanged(Nothing, Nothing)

@@ -7,14 +7,14 @@ Public Class JSONStreamer
     Private Shared ReadOnly Backspace As Char = vbBack
     Private Shared ReadOnly Formfeed As Char = vbFormFeed
     Private Shared ReadOnly Linefeed As Char = vbLf
-    Private Shared ReadOnly NewLine As Char = vbVerticalTab
+    Private Shared ReadOnly VerticalTab As Char = vbVerticalTab
     Private Shared ReadOnly CarriageReturn As Char = vbCr
     Private Shared ReadOnly Tab As Char = vbTab
     Private Shared ReadOnly OpenCBracket As Char = "{".ToCharArray()(0)
     Private Shared ReadOnly CloseCBracket As Char = "}".ToCharArray()(0)
     Private Shared ReadOnly OpenSqBracket As Char = "[".ToCharArray()(0)
     Private Shared ReadOnly CloseSqBracket As Char = "]".ToCharArray()(0)
-    Private Shared ReadOnly Colen As Char = ":".ToCharArray()(0)
+    Private Shared ReadOnly Colon As Char = ":".ToCharArray()(0)
     Private Shared ReadOnly Comma As Char = ",".ToCharArray()(0)
 
     Private Shared ReadOnly cFalse() As Char = "false".ToCharArray
@@ -28,7 +28,7 @@ Public Class JSONStreamer
     ''' written as \t.
     ''' </summary>
     Private Shared ReadOnly ControlChars() As Char = {Backslash, Quote, Forwardslash, Tab}
-    Private Shared ReadOnly ControlChars2() As Char = {Formfeed, Linefeed, NewLine, Backspace, CarriageReturn}
+    Private Shared ReadOnly ControlChars2() As Char = {Formfeed, Linefeed, VerticalTab, Backspace, CarriageReturn}
     ''' <summary>
     ''' Includes '.', so a value such as .5 is accepted as a number.
     ''' </summary>
@@ -90,7 +90,7 @@ Public Class JSONStreamer
                 chars.Add("t"c)
             Case Linefeed
                 chars.Add("n"c)
-            Case NewLine
+            Case VerticalTab
                 chars.AddRange("u000b")
             Case Backslash
                 chars.Add(Backslash)
@@ -237,7 +237,7 @@ Public Class JSONStreamer
         While True
             Dim nextKey As String = ReadJSONString(pStream).GetKnownString
 
-            SkipWhiteSpaceTo(pStream, Colen)
+            SkipWhiteSpaceTo(pStream, Colon)
             pStream.Read()
             Dim nextValue As JSONValue = ReadJSONValue(pStream)
 
@@ -375,7 +375,7 @@ Public Class JSONStreamer
     Private Function ReadJSONString(ByVal pStream As StringReader) As JSONValue
         Dim at As Integer = 0
         Dim InEscape As Boolean = False
-        Dim mystringbuilder As New List(Of Char)
+        Dim myCharList As New List(Of Char)
         SkipWhiteSpaceTo(pStream, Quote)
         While (pStream.Peek() >= 0)
             Dim myChar As Char = ChrW(pStream.Read())
@@ -410,7 +410,7 @@ Public Class JSONStreamer
                     Throw New Exception("String contains backslach without a following control character.")
 
                 Else
-                    mystringbuilder.Add(myChar)
+                    myCharList.Add(myChar)
                     InEscape = False
                     hadEscape = False
                 End If
@@ -418,9 +418,9 @@ Public Class JSONStreamer
             ElseIf myChar = Backslash Then
                 InEscape = True
             ElseIf myChar = Quote Then
-                Return New JSONValue(New String(mystringbuilder.ToArray))
+                Return New JSONValue(New String(myCharList.ToArray))
             Else
-                mystringbuilder.Add(myChar)
+                myCharList.Add(myChar)
             End If
             at = at + 1
         End While

@@ -2,13 +2,13 @@ Imports System.IO
 Public Class JSON
 
 
-    Public Shared Function GetValueOf(pPath As String, JSONRval As System.Collections.Generic.Dictionary(Of String, ezjson.JSONValue), pJsonType As ezjson.JSONValue.JSONValueType) As ezjson.JSONRval
+    Public Shared Function GetValueOf(pPath As String, pRoot As System.Collections.Generic.Dictionary(Of String, ezjson.JSONValue), pJsonType As ezjson.JSONValue.JSONValueType) As ezjson.JSONRval
 
         'Parse the path into a string array
         Dim pathParts As String() = pPath.Split("/"c)
         ' Wraps the root dictionary as a value so the loop can treat the root like any nested
         ' object.
-        Dim s As New JSONValue(JSONRval)
+        Dim s As New JSONValue(pRoot)
 
         ' Walks every path part except the last, each of which must name an object. For "a/b/c"
         ' this steps into "a" then "b", and "c" is looked up below. A one-part path skips the loop
@@ -130,17 +130,17 @@ Public Class JSONObject
             pStreamWriter.Write(ind.Inc().CrAndTabs())
 
             ' Makes sure a comma goes before every key except the first.
-            Dim i As Boolean = True
+            Dim isFirst As Boolean = True
 
             ' Locks the dictionary instance, so other code locking the same instance cannot change
             ' it during the enumeration.
             SyncLock Value
                 For Each key As String In Value.Keys
-                    If Not i Then
+                    If Not isFirst Then
                         pStreamWriter.Write(",")
                         pStreamWriter.Write(ind.CrAndTabs())
                     Else
-                        i = False
+                        isFirst = False
                     End If
 
                     pStreamWriter.Write(JSONStreamer.EncodeString(key))
@@ -157,19 +157,13 @@ Public Class JSONObject
     End Sub
 
     Public Overrides Function ToString() As String
-        Dim rval As String = ""
         Dim p As New JSONStreamer()
-
-        rval = p.WriteJSONData(Me)
-
-        Return rval
+        Return p.WriteJSONData(Me)
     End Function
 
     Public Shared Function Parse(s As String) As JSONObject
-        Dim rval As JSONObject = Nothing
         Dim p As New JSONStreamer()
-        rval = New JSONObject(p.ReadJSONData(s))
-        Return rval
+        Return New JSONObject(p.ReadJSONData(s))
     End Function
 
 End Class
